@@ -1,17 +1,10 @@
 Imports System.Text
 
 ''' <summary>
-''' Holds a copy of ErrooSettings in shared fields. Values are copied only when SetConfig runs,
+''' Copies ErrooSettings into the shared properties of Config. Values are copied only when SetConfig runs,
 ''' so later changes to ErrooSettings take effect only after SetConfig is called again.
 ''' </summary>
-Friend Class Config
-
-    Friend Shared AppName As String
-    Friend Shared AppUrl As String
-    Friend Shared LogPath As String
-    Friend Shared EmailTo As String
-    Friend Shared Encoding As Encoding
-    Friend Shared ExcludedCollectionKeywords() As String
+Partial Public Class Config
 
     Friend Shared Sub SetConfig()
         SetAppName()

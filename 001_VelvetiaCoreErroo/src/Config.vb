@@ -7,7 +7,7 @@ Imports Velvetia.Core.Utils.IOUtil
 ''' Static settings for the error handler. LoadFromXml overwrites them from the application
 ''' configuration, using the current values as defaults.
 ''' </summary>
-Public Class Config
+Partial Public Class Config
 
 
 #Region "Public members"
@@ -58,7 +58,7 @@ Public Class Config
                 ' it is joined to the base path.
                 value = value.Replace("\", "/")
                 Dim basePath As String
-                If GetAppType() = AppTypeEnum.Web Then
+                If GetAppType() = AppTypeEnum.AspNetApp Then
                     basePath = System.Web.HttpRuntime.AppDomainAppPath & "/"
                 Else
                     basePath = System.IO.Path.GetDirectoryName(System.Windows.Forms.Application.ExecutablePath) & "/"

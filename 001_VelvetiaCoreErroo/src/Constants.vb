@@ -47,7 +47,7 @@ Friend Class UserInfo
 
     Friend Shared Function GetUserIP() As String
         Select Case Core.Utils.AssemblyUtil.GetAppType
-            Case Utils.AppTypeEnum.Web
+            Case Utils.AppTypeEnum.AspNetApp
                 Return GetUserIP_AspNet()
             Case Else
                 Return GetUserIP_WindowsForms()

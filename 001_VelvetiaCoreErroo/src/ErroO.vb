@@ -1,6 +1,15 @@
 Public Class ErroO
 
     ''' <summary>
+    ''' The outputs of one Log call. Each flag starts from Config.
+    ''' </summary>
+    Public Class Type
+        Public Property DoEventLog As Boolean = Config.DoEventLog
+        Public Property DoLogFile As Boolean = Config.DoFileLog
+        Public Property DoShowDialog As Boolean = Config.DoShowDialog
+    End Class
+
+    ''' <summary>
     ''' Runs on first use of the class, so settings are loaded before any Log call.
     ''' </summary>
     Shared Sub New()

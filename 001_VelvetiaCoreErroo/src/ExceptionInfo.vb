@@ -280,7 +280,7 @@ Public Class ExceptionInfo
             .Append("<br />")
             .Append("<b>" & My.Resources.Messages.ErrooReferenceNotice & "</b>")
 
-            HTML = .ToString
+            HTML = ReplaceOutput(.ToString)
         End With
     End Sub
 
