@@ -1,7 +1,7 @@
 Imports System.Text
 
 ''' <summary>
-''' Copies ErrooSettings into the shared properties of Config. Values are copied only when SetConfig runs,
+''' Copies ErrooSettings into Config's properties. Values are copied only when SetConfig runs,
 ''' so later changes to ErrooSettings take effect only after SetConfig is called again.
 ''' </summary>
 Partial Public Class Config
