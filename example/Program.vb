@@ -17,7 +17,7 @@ End Module
 Public Class MainForm
     Inherits Form
 
-    Private WithEvents TxtMessage As New TextBox With {.Left = 10, .Top = 10, .Width = 260, .Text = "Something went wrong"}
+    Private TxtMessage As New TextBox With {.Left = 10, .Top = 10, .Width = 260, .Text = "Something went wrong"}
     Private WithEvents ButThrow As New Button With {.Left = 10, .Top = 40, .Width = 260, .Text = "Throw an exception"}
 
     Public Sub New()
