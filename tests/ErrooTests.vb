@@ -51,6 +51,8 @@ Public Class ErrooTests
         Assert.DoesNotContain("Request.QueryString", html)
 
         Assert.Contains("<h4>An unexpected error has occurred.", ErrorHandler.Handle(ex, "", True))
+        ' One that was never thrown has no TargetSite and no StackTrace.
+        Assert.Contains("never thrown", ErrorHandler.Handle(New InvalidOperationException("never thrown"), "", True))
     End Sub
 
     <Fact>
@@ -87,11 +89,13 @@ Public Class ErrooTests
         Config.DoEventLog = True
 
         ErrorHandler.Handle(Thrown(New InvalidOperationException(marker)), "")
+        ErrorHandler.Handle(New InvalidOperationException("never thrown " & marker), "")
 
         Dim entries = New EventLog("Application").Entries.Cast(Of EventLogEntry)()
         Assert.Contains(entries, Function(e) e.Source = "VelvetiaCoreTests" AndAlso
                                              e.EntryType = EventLogEntryType.Error AndAlso
                                              e.Message.Contains("Message: " & marker))
+        Assert.Contains(entries, Function(e) e.Message.Contains("Message: never thrown " & marker))
     End Sub
 
     <Fact>
@@ -109,6 +113,9 @@ Public Class ErrooTests
                              dialog.Controls.Find("TxtMoreInfo", True)(0).Text}
                     CType(dialog.Controls("ButContinue"), Button).PerformClick()
                 End Sub
+            timer.Start()
+            ErrorHandler.Handle(New InvalidOperationException("never thrown"), "")
+            Assert.Equal("Error: never thrown", texts(0))
             timer.Start()
             ErrorHandler.Handle(Thrown(New InvalidOperationException("printer offline")), "Printing failed")
         End Using
@@ -128,8 +135,8 @@ Public Class ErrooTests
         Try
             Application.OnThreadException(Thrown(New InvalidOperationException("ui fault")))
             Assert.Equal(before + 1, ErrorHandler.Count)
-            ' The report of an exception that was never thrown fails; the handler swallows that.
-            Application.OnThreadException(New InvalidOperationException("never thrown"))
+            ' A report that fails, here of no exception at all, is swallowed.
+            Application.OnThreadException(Nothing)
         Finally
             RemoveHandler Application.ThreadException, AddressOf ErrorHandler.OnThreadException
         End Try
@@ -197,9 +204,23 @@ Public Class ErrooTests
             Assert.Contains("<td>UserPassword</td><td>[[HIDDEN]]</td>", html)
             Assert.DoesNotContain("hunter2", html)
             Assert.Contains("ERROR!", output.ToString)
+
+            ' A request with no User-Agent, as from a script.
+            HttpContext.Current = New HttpContext(New SimpleWorkerRequest("/", AppDomain.CurrentDomain.BaseDirectory, "script.aspx", "", output))
+            Assert.Contains("<td>/script.aspx</td>", ErrorHandler.Handle(Thrown(New InvalidOperationException("no agent")), "", True))
         Finally
             HttpContext.Current = Nothing
         End Try
+
+        ' A web host runs the app in an AppDomain with no entry assembly: the report names the app's.
+        Dim host As AppDomain = AppDomain.CreateDomain("host", Nothing, AppDomain.CurrentDomain.SetupInformation)
+        host.DoCallBack(AddressOf ReportInHost)
+        Assert.Contains("/Tests.dll</td>", CStr(host.GetData("html")))
+        AppDomain.Unload(host)
+    End Sub
+
+    Private Shared Sub ReportInHost()
+        AppDomain.CurrentDomain.SetData("html", ErrorHandler.Handle(Thrown(New InvalidOperationException("hosted")), "", True))
     End Sub
 
 End Class

@@ -70,9 +70,11 @@ Public Class ExceptionInfo
         Dim asmEntry As Assembly
 
         ' GetEntryAssembly returns Nothing when there is no managed entry point, as under
-        ' ASP.NET; GetCallingAssembly is then used.
+        ' ASP.NET; the assembly of the first caller outside this library is then used.
         asmEntry = Assembly.GetEntryAssembly
-        If asmEntry Is Nothing Then asmEntry = Assembly.GetCallingAssembly
+        If asmEntry Is Nothing Then asmEntry = (From frame In New Diagnostics.StackTrace().GetFrames _
+                                                Select asm = frame.GetMethod?.DeclaringType?.Assembly _
+                                                Where asm IsNot Nothing AndAlso asm IsNot GetType(ExceptionInfo).Assembly).FirstOrDefault
 
 
         ' Each value has its own Try, so one failure sets only that field to Undefined. If no
@@ -206,7 +208,7 @@ Public Class ExceptionInfo
             ' have a request.
             If AssemblyUtil.GetAppType = AppTypeEnum.AspNetApp Then
                 If ctx.Request IsNot Nothing Then
-                    col.Add("User Agent", HttpContext.Current.Request.UserAgent.ToString)
+                    col.Add("User Agent", HttpContext.Current.Request.UserAgent)
                 End If
             End If
 
@@ -304,11 +306,11 @@ Public Class ExceptionInfo
             .Append(HttpUtility.HtmlEncode(ex.Source))
             .Append("<br />")
             .Append("<b>" & My.Resources.Messages.Method & ":</b> ")
-            .Append(HttpUtility.HtmlEncode(ex.TargetSite.Name))
+            .Append(HttpUtility.HtmlEncode(ex.TargetSite?.Name))
             .Append("<br /><br />")
             .Append("<b>" & My.Resources.Messages.Details & ":</b> ")
             .Append("<div class='stack'>")
-            .Append(HttpUtility.HtmlEncode(ex.StackTrace).Replace(Environment.NewLine, "<br />"))
+            .Append(HttpUtility.HtmlEncode(ex.StackTrace)?.Replace(Environment.NewLine, "<br />"))
             .Append("</div></div><br />")
             Return .ToString
         End With
@@ -375,7 +377,7 @@ Public Class ExceptionInfo
                     ' of UserPassword, but keyword Pass hides nothing. The first match ends
                     ' the search.
                     For j As Integer = 0 To Config.ExcludedCollectionKeywords.Length - 1
-                        If objCollection.Keys(i).ToLower.Contains(Config.ExcludedCollectionKeywords(j)) = True Then
+                        If objCollection.Keys(i)?.ToLower.Contains(Config.ExcludedCollectionKeywords(j)) = True Then
                             hideValue = True
                             Exit For
                         End If

@@ -73,7 +73,7 @@ Friend Class Handler
             .Append(My.Resources.Messages.Type & ": " & _Exception.BaseException.GetType.FullName & Environment.NewLine)
             .Append(My.Resources.Messages.Message & ": " & _Exception.BaseException.Message & Environment.NewLine)
             .Append(My.Resources.Messages.Source & ": " & _Exception.BaseException.Source & Environment.NewLine)
-            .Append(My.Resources.Messages.Method & ": " & _Exception.BaseException.TargetSite.Name & Environment.NewLine)
+            .Append(My.Resources.Messages.Method & ": " & _Exception.BaseException.TargetSite?.Name & Environment.NewLine)
             .Append(Environment.NewLine)
 
             .Append(My.Resources.Messages.Details & ": " & Environment.NewLine)
@@ -138,7 +138,7 @@ Friend Class Handler
             .Append(Environment.NewLine & "------------------------------------------------------------" & Environment.NewLine)
             .Append(My.Resources.Messages.Type & ": " & _Exception.BaseException.GetType.FullName & Environment.NewLine)
             .Append(My.Resources.Messages.Source & ": " & _Exception.BaseException.Source & Environment.NewLine)
-            .Append(My.Resources.Messages.Method & ": " & _Exception.BaseException.TargetSite.Name & Environment.NewLine)
+            .Append(My.Resources.Messages.Method & ": " & _Exception.BaseException.TargetSite?.Name & Environment.NewLine)
             .Append(My.Resources.Messages.Message & ": " & _Exception.BaseException.Message & Environment.NewLine & Environment.NewLine)
             .Append(My.Resources.Messages.Details & ": " & Environment.NewLine & _Exception.BaseException.StackTrace & Environment.NewLine)
             .Append(Environment.NewLine)
