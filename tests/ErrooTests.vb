@@ -215,8 +215,9 @@ Public Class ErrooTests
         ' A web host runs the app in an AppDomain with no entry assembly: the report names the app's.
         Dim host As AppDomain = AppDomain.CreateDomain("host", Nothing, AppDomain.CurrentDomain.SetupInformation)
         host.DoCallBack(AddressOf ReportInHost)
-        Assert.Contains("/Tests.dll</td>", CStr(host.GetData("html")))
+        Dim hostHtml As String = CStr(host.GetData("html"))
         AppDomain.Unload(host)
+        Assert.Contains("/Tests.dll</td>", hostHtml)
     End Sub
 
     Private Shared Sub ReportInHost()
