@@ -1,5 +1,3 @@
-Imports System.Text
-
 ''' <summary>
 ''' Copies ErrooSettings into Config's properties. Values are copied only when SetConfig runs,
 ''' so later changes to ErrooSettings take effect only after SetConfig is called again.
