@@ -2,42 +2,42 @@ Friend Class SystemInfo
 
     Friend Shared Function GetRAM() As String
 
-        Dim XComputer As New Microsoft.VisualBasic.Devices.Computer
+        Dim computer As New Microsoft.VisualBasic.Devices.Computer
 
-        Dim XResult As String
+        Dim result As String
 
-        Dim XAvailable As Integer
-        Dim XTotal As Integer
+        Dim available As Integer
+        Dim total As Integer
 
 
         Try
 
             ' Bytes are divided by 1024^2 to give MB, then rounded to an Integer. For example,
             ' 8,589,934,592 bytes gives 8192 MB.
-            XAvailable = Convert.ToInt32(Convert.ToInt64(XComputer.Info.AvailablePhysicalMemory) / (1024 ^ 2))
-            XTotal = Convert.ToInt32(Convert.ToInt64(XComputer.Info.TotalPhysicalMemory) / (1024 ^ 2))
-            XResult = XAvailable & " " & My.Resources.Messages.Free & " / " & XTotal & " " & My.Resources.Messages.Total & " MB"
+            available = Convert.ToInt32(Convert.ToInt64(computer.Info.AvailablePhysicalMemory) / (1024 ^ 2))
+            total = Convert.ToInt32(Convert.ToInt64(computer.Info.TotalPhysicalMemory) / (1024 ^ 2))
+            result = available & " " & My.Resources.Messages.Free & " / " & total & " " & My.Resources.Messages.Total & " MB"
 
         Catch
-            XResult = My.Resources.Messages.Undefined
+            result = My.Resources.Messages.Undefined
         End Try
 
-        Return XResult
+        Return result
     End Function
 
 
     Friend Shared Function GetOS() As String
 
-        Dim XResult As String
+        Dim result As String
 
         Try
             Dim computer As New Microsoft.VisualBasic.Devices.Computer
-            XResult = computer.Info.OSFullName
+            result = computer.Info.OSFullName
         Catch
-            XResult = My.Resources.Messages.Undefined
+            result = My.Resources.Messages.Undefined
         End Try
 
-        Return XResult
+        Return result
     End Function
 
 
@@ -56,66 +56,66 @@ Friend Class UserInfo
 
 
     Friend Shared Function GetUserIP_AspNet() As String
-        Dim XIP As String
+        Dim ip As String
 
         Try
             ' HttpContext.Current is Nothing outside a request, and the resulting exception
             ' falls through to the undefined text.
-            XIP = Web.HttpContext.Current.Request.UserHostAddress
+            ip = Web.HttpContext.Current.Request.UserHostAddress
         Catch
-            XIP = My.Resources.Messages.Undefined
+            ip = My.Resources.Messages.Undefined
         End Try
 
-        Return XIP
+        Return ip
     End Function
 
 
     Friend Shared Function GetUserIP_WindowsForms() As String
-        Dim XIP As String
+        Dim ip As String
 
         Try
-            Dim XIPAddressList() As System.Net.IPAddress
-            Dim XX As Integer
-            Dim XHostEntry As System.Net.IPHostEntry
-            XIP = String.Empty
-            XHostEntry = System.Net.Dns.GetHostEntry(System.Net.Dns.GetHostName())
-            XIPAddressList = XHostEntry.AddressList
+            Dim addressList() As System.Net.IPAddress
+            Dim i As Integer
+            Dim hostEntry As System.Net.IPHostEntry
+            ip = String.Empty
+            hostEntry = System.Net.Dns.GetHostEntry(System.Net.Dns.GetHostName())
+            addressList = hostEntry.AddressList
             ' Each non-loopback address overwrites the previous one, so the last one in the
             ' list is returned, not the first.
-            For XX = 0 To XIPAddressList.Length - 1
-                If Not System.Net.IPAddress.IsLoopback(XIPAddressList(XX)) Then
-                    XIP = XIPAddressList(XX).ToString()
+            For i = 0 To addressList.Length - 1
+                If Not System.Net.IPAddress.IsLoopback(addressList(i)) Then
+                    ip = addressList(i).ToString()
                 End If
             Next
             ' If every address is loopback, the first entry is used. If the list is empty,
             ' indexing throws and the catch returns the undefined text.
-            If XIP.Length < 1 Then
-                XIP = XIPAddressList(0).ToString()
+            If ip.Length < 1 Then
+                ip = addressList(0).ToString()
             End If
         Catch
-            XIP = My.Resources.Messages.Undefined
+            ip = My.Resources.Messages.Undefined
         End Try
 
-        Return XIP
+        Return ip
     End Function
 
 
     Friend Shared Function GetUserLanguage() As String
 
-        Dim XLanguage As String
+        Dim language As String
 
         Try
-            XLanguage = System.Threading.Thread.CurrentThread.CurrentUICulture.Name
+            language = System.Threading.Thread.CurrentThread.CurrentUICulture.Name
         Catch
             ' The formatting culture is the fallback when the UI culture cannot be read.
             Try
-                XLanguage = System.Threading.Thread.CurrentThread.CurrentCulture.Name
+                language = System.Threading.Thread.CurrentThread.CurrentCulture.Name
             Catch
-                XLanguage = My.Resources.Messages.Undefined
+                language = My.Resources.Messages.Undefined
             End Try
         End Try
 
-        Return XLanguage
+        Return language
     End Function
 
 End Class
