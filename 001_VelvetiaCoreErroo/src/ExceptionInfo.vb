@@ -122,7 +122,6 @@ Public Class ExceptionInfo
     '/ [GetHTML] attempts to write an exception report in HTML format.
     Friend Sub GetHTML()
         Dim iex As Exception = BaseException.InnerException
-        Dim iPosMin As Integer = 30
         Dim sbHTML As New StringBuilder
         Dim col As New Collections.Specialized.NameValueCollection
         Dim ctx As HttpContext
