@@ -36,9 +36,9 @@ Public Class ErroO
     End Sub
 
     Public Shared Sub Log(ByVal ex As System.Exception, ByVal customMessage As String, ByVal t As [Type])
-        Dim objErrooException As New ExceptionInfo(ex, customMessage)
+        Dim objExceptionInfo As New ExceptionInfo(ex, customMessage)
         ' The handler does all its work in its constructor, so the instance is not kept.
-        Dim objErrooHandler As New Handler(objErrooException, t.DoEventLog, t.DoLogFile, t.DoShowDialog)
+        Dim objErrooHandler As New Handler(objExceptionInfo, t.DoEventLog, t.DoLogFile, t.DoShowDialog)
     End Sub
 
 End Class

@@ -13,12 +13,12 @@ Public Class Security
     Dim password As String = String.Empty
     'Define the characters that compose the password randomly.
     Dim strAllCharacters As String = "ABCDEFGHIJKLMNOPQRSTUVXZWYabcdefghijklmnopqrstuvxzwy0123456789"
-    Dim lngCharacterNumbers As Integer = strAllCharacters.Length
+    Dim intCharacterCount As Integer = strAllCharacters.Length
     Using objRandom As New RNGCryptoServiceProvider
       ' A length of zero or less returns an empty string.
       For counter As Integer = 1 To length
         password = password & _
-         strAllCharacters.Substring(NextIndex(objRandom, lngCharacterNumbers), 1)
+         strAllCharacters.Substring(NextIndex(objRandom, intCharacterCount), 1)
       Next
     End Using
     Return password
